@@ -140,7 +140,7 @@ Module Common
             End Try
 
         End If
-        regkeys.Close()
+        If regkeys IsNot Nothing Then regkeys.Close()
         Dim timeis As Date = Now
         ' Slashes, colons and spaces in the time text become dashes because slashes and colons
         ' cannot appear in a file name. For example, "10:05:07 AM" becomes "10-05-07-AM".
@@ -314,6 +314,6 @@ Module Common
                 MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
         End If
-        regkeys.Close()
+        If regkeys IsNot Nothing Then regkeys.Close()
     End Sub
 End Module
