@@ -92,7 +92,7 @@ Module Common
         ' NetTrans\0001 and the other two values under VxD\MSTCP, while NT keeps all three under
         ' Tcpip\Parameters. The labels are matched as exact text, so they must stay in step with
         ' the strings OS_Version returns.
-        If OS_Version() = "Windows 95" Or OS_Version() = "Windows 98 Second Edition" Or OS_Version() = "Windows 98" Or OS_Version() = "Windows ME" Then
+        If OS_Version() = "Windows 95" Or OS_Version() = "Windows 98 Second Edition" Or OS_Version() = "Windows 98" Or OS_Version() = "Windows Me" Then
             regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Class\NetTrans\0001", True)
             ' Each value is read in its own Try, so one failed read shows a message and the
             ' remaining values are still read.
@@ -212,27 +212,27 @@ Module Common
         ' StartupRegCheck uses.
         If GetSetting("norvovan", "netspeedboost60", "optimize", "no") = "no" Then extraOptimization = False
         Dim regkeys As RegistryKey = Nothing
-        If OS_Version() = "Windows 95" Or OS_Version() = "Windows 98 Second Edition" Or OS_Version() = "Windows 98" Or OS_Version() = "Windows ME" Then
+        If OS_Version() = "Windows 95" Or OS_Version() = "Windows 98 Second Edition" Or OS_Version() = "Windows 98" Or OS_Version() = "Windows Me" Then
             regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Class\NetTrans\0001", True)
             ' Each write has its own Try, so one denied write shows a message and the remaining
             ' writes are still attempted.
             Try
-                regkeys.SetValue("MaxMTU", maxmtu, RegistryValueKind.String)
+                regkeys.SetValue("MaxMTU", CStr(maxmtu), RegistryValueKind.String)
             Catch ex As Exception
                 MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
             regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\VxD\MSTCP", True)
             Try
-                ' The Double is stored as its text form because the value kind is String.
-                regkeys.SetValue("DefaultRcvWindow", defaultrcvwindow, RegistryValueKind.String)
+                ' The Double is passed as its text, which the String kind stores as it is.
+                regkeys.SetValue("DefaultRcvWindow", CStr(defaultrcvwindow), RegistryValueKind.String)
             Catch ex As Exception
                 MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
             regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\VxD\MSTCP", True)
             Try
-                regkeys.SetValue("DefaultTTL", ttl, RegistryValueKind.String)
+                regkeys.SetValue("DefaultTTL", CStr(ttl), RegistryValueKind.String)
             Catch ex As Exception
                 MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
@@ -249,21 +249,21 @@ Module Common
         ElseIf OS_Version() = "Windows NT 3.51" Or OS_Version() = "Windows NT 4.0" Or OS_Version() = "Windows 2000" Or OS_Version() = "Windows XP" Or OS_Version() = "Windows Server 2003" Or OS_Version() = "Windows Vista" Then
             regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
             Try
-                regkeys.SetValue("MaxMTU", maxmtu, RegistryValueKind.String)
+                regkeys.SetValue("MaxMTU", CStr(maxmtu), RegistryValueKind.String)
             Catch ex As Exception
                 MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
             regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
             Try
-                regkeys.SetValue("DefaultRcvWindow", defaultrcvwindow, RegistryValueKind.String)
+                regkeys.SetValue("DefaultRcvWindow", CStr(defaultrcvwindow), RegistryValueKind.String)
             Catch ex As Exception
                 MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
             regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
             Try
-                regkeys.SetValue("DefaultTTL", ttl, RegistryValueKind.String)
+                regkeys.SetValue("DefaultTTL", CStr(ttl), RegistryValueKind.String)
             Catch ex As Exception
                 MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
