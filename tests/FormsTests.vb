@@ -33,15 +33,25 @@ Public Class FormsTests
     End Sub
 
     <Fact>
-    Public Sub ExitClosesBothWindows()
-        Dim welcome = Program.Forms.frmwelcome
-        Dim main = Program.Forms.frmmain
-        welcome.Show()
-        welcome.Button1.PerformClick()
-        Assert.True(main.Visible)
-        Assert.False(welcome.Visible)
-        main.Button3.PerformClick()
-        Assert.True(welcome.IsDisposed)
-        Assert.True(main.IsDisposed)
+    Public Sub ExitClosesBothWindowsAndEndsTheProgram()
+        Dim windows As New List(Of Form)
+        Dim stillRunning = False
+        Dim afterNext As Boolean() = {}
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick,
+            Sub()
+                ' A second tick finds the program still running: its loop is ended so that the test fails.
+                If windows.Count > 0 Then stillRunning = True : Application.ExitThread() : Return
+                windows.AddRange({Program.Forms.frmwelcome, Program.Forms.frmmain})
+                Program.Forms.frmwelcome.Button1.PerformClick()
+                afterNext = windows.Select(Function(window) window.Visible).ToArray()
+                Program.Forms.frmmain.Button3.PerformClick()
+            End Sub
+        timer.Start()
+        Program.Application.Run({})
+        timer.Dispose()
+        Assert.Equal({False, True}, afterNext)
+        Assert.False(stillRunning)
+        Assert.True(windows.All(Function(window) window.IsDisposed))
     End Sub
 End Class
