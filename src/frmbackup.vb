@@ -7,9 +7,9 @@ Public Class frmbackup
 
     Private Sub frmbackup_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim resultfile As FileInfo
-        Dim dir As New DirectoryInfo(Environment.CurrentDirectory)
+        Dim dir As New DirectoryInfo(Application.StartupPath)
         Dim files() As FileInfo
-        ' Restore points are looked up in the current working directory.
+        ' Restore points are looked up beside the program, where StartupRegCheck writes them.
         files = dir.GetFiles("net65log-*.txt")
         Dim res As String = ""
         Dim dat As String = ""
@@ -60,7 +60,7 @@ Public Class frmbackup
         Dim fresult As String = ""
         filepath = Split(ListBox1.Text, "(")(1)
         filepath = filepath.Substring(0, filepath.Length - 1)
-        fresult = Environment.CurrentDirectory & "\" & filepath
+        fresult = Application.StartupPath & "\" & filepath
         Dim sr As New StreamReader(fresult)
         Dim file As String = ""
         file = sr.ReadToEnd
