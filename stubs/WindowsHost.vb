@@ -3,8 +3,6 @@
 ' the keys where Windows's TCP/IP stack keeps its values for that platform; Dispose deletes the
 ' keys it created and puts the real identity back. Mono's Windows Forms cannot draw or open a
 ' message box while a Windows identity is set, so no window is to be shown while it is in use.
-Imports System.Reflection
-Imports Microsoft.Win32
 
 Friend Class WindowsHost
     Implements IDisposable

@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports Program = NETSpeedBoost65.My.MyProject
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class FormsTests

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Answers the message boxes that an action opens: a timer ticks inside each box's own message
 ''' loop, notes its caption and text and sets its DialogResult.

@@ -1,14 +1,9 @@
-Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
-Imports Microsoft.Win32
-
 Public Class RegistryTests
-    Private Const Product As String = "Software\VB and VBA Program Settings\"
+    Private Const Settings As String = "Software\VB and VBA Program Settings\"
 
     Public Sub New()
-        Registry.CurrentUser.DeleteSubKeyTree(Product & "norvovan.com", False)
-        Registry.CurrentUser.DeleteSubKeyTree(Product & "norvovan", False)
+        Registry.CurrentUser.DeleteSubKeyTree(Settings & "norvovan.com", False)
+        Registry.CurrentUser.DeleteSubKeyTree(Settings & "norvovan", False)
     End Sub
 
     <Theory>
@@ -37,7 +32,7 @@ Public Class RegistryTests
         Dim saved = Function(name As String) GetSetting("norvovan.com", ".netspeedboost", name)
         Assert.Equal({"1400", "8760", "128", "576", "6096", "64"},
                      {saved("firstmtu"), saved("firstreceivewindow"), saved("firstttl"), saved("lastmtu"), saved("lastreceivewindow"), saved("lastttl")})
-        Registry.CurrentUser.DeleteSubKeyTree(Product & "norvovan.com")
+        Registry.CurrentUser.DeleteSubKeyTree(Settings & "norvovan.com")
     End Sub
 
     Private Function RecordedPoint(ByVal host As WindowsHost, ByVal mtu As String, ByVal window As String, ByVal ttl As String) As String
@@ -67,7 +62,7 @@ Public Class RegistryTests
                 Assert.Equal(If(registered, New Object() {1, 1, 1, 2, "0"}, New Object() {Nothing, Nothing, Nothing, Nothing, Nothing}), extras)
             End Using
         End Using
-        Registry.CurrentUser.DeleteSubKeyTree(Product & "norvovan", False)
+        Registry.CurrentUser.DeleteSubKeyTree(Settings & "norvovan", False)
     End Sub
 
     <Fact>
