@@ -3,17 +3,12 @@
 Public Class FormsTests
     <Fact>
     Public Sub StartShowsWelcomeAndRecordsRestorePoint()
-        Dim before = Directory.GetFiles(Application.StartupPath, "net65log-*.txt")
         Dim app = Program.Application
         app.GetType().GetMethod("OnCreateMainForm", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(app, Nothing)
         Dim main = CType(app.GetType().GetProperty("MainForm", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(app), Form)
         Assert.IsType(Of frmwelcome)(main)
-        main.Show()
-        Dim added = Directory.GetFiles(Application.StartupPath, "net65log-*.txt").Except(before).ToList()
+        Dim point = Recorded(AddressOf main.Show)
         main.Hide()
-        Assert.Single(added)
-        Dim point = File.ReadAllText(added(0))
-        File.Delete(added(0))
         Assert.Contains("mtu:", point)
         Assert.Contains("receivewindow:", point)
         Assert.Contains("ttl:", point)

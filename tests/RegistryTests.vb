@@ -41,12 +41,7 @@ Public Class RegistryTests
             key.SetValue("DefaultRcvWindow", window)
             key.SetValue("DefaultTTL", ttl)
         End Using
-        Dim before = Directory.GetFiles(Application.StartupPath, "net65log-*.txt")
-        StartupRegCheck()
-        Dim point = Directory.GetFiles(Application.StartupPath, "net65log-*.txt").Except(before).Single()
-        Dim text = File.ReadAllText(point)
-        File.Delete(point)
-        Return text
+        Return Recorded(AddressOf StartupRegCheck)
     End Function
 
     <Theory>
