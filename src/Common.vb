@@ -93,7 +93,7 @@ Module Common
         ' Tcpip\Parameters. The labels are matched as exact text, so they must stay in step with
         ' the strings OS_Version returns.
         If OS_Version() = "Windows 95" Or OS_Version() = "Windows 98 Second Edition" Or OS_Version() = "Windows 98" Or OS_Version() = "Windows Me" Then
-            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Class\NetTrans\0001", True)
+            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Class\NetTrans\0001", False)
             ' Each value is read in its own Try, so one failed read shows a message and the
             ' remaining values are still read.
             Try
@@ -104,35 +104,35 @@ Module Common
                 MsgBox("There was an error opening one of the required registry keys." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
-            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\VxD\MSTCP", True)
+            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\VxD\MSTCP", False)
             Try
                 regkey = CStr(regkeys.GetValue("DefaultRcvWindow", ""))
             Catch ex As Exception
                 MsgBox("There was an error opening one of the required registry keys." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
-            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\VxD\MSTCP", True)
+            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\VxD\MSTCP", False)
             Try
                 regleft = CStr(regkeys.GetValue("DefaultTTL", ""))
             Catch ex As Exception
                 MsgBox("There was an error opening one of the required registry keys." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
         ElseIf OS_Version() = "Windows NT 3.51" Or OS_Version() = "Windows NT 4.0" Or OS_Version() = "Windows 2000" Or OS_Version() = "Windows XP" Or OS_Version() = "Windows Server 2003" Or OS_Version() = "Windows Vista" Then
-            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
+            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", False)
             Try
                 regextra = CStr(regkeys.GetValue("MaxMTU", ""))
             Catch ex As Exception
                 MsgBox("There was an error opening one of the required registry keys." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
-            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
+            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", False)
             Try
                 regkey = CStr(regkeys.GetValue("DefaultRcvWindow", ""))
             Catch ex As Exception
                 MsgBox("There was an error opening one of the required registry keys." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
-            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
+            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", False)
             Try
                 regleft = CStr(regkeys.GetValue("DefaultTTL", ""))
             Catch ex As Exception
@@ -213,25 +213,25 @@ Module Common
         If GetSetting("norvovan", "netspeedboost60", "optimize", "no") = "no" Then extraOptimization = False
         Dim regkeys As RegistryKey = Nothing
         If OS_Version() = "Windows 95" Or OS_Version() = "Windows 98 Second Edition" Or OS_Version() = "Windows 98" Or OS_Version() = "Windows Me" Then
-            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Class\NetTrans\0001", True)
             ' Each write has its own Try, so one denied write shows a message and the remaining
             ' writes are still attempted.
             Try
+                regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Class\NetTrans\0001", True)
                 regkeys.SetValue("MaxMTU", CStr(maxmtu), RegistryValueKind.String)
             Catch ex As Exception
                 MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
-            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\VxD\MSTCP", True)
             Try
+                regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\VxD\MSTCP", True)
                 ' The Double is passed as its text, which the String kind stores as it is.
                 regkeys.SetValue("DefaultRcvWindow", CStr(defaultrcvwindow), RegistryValueKind.String)
             Catch ex As Exception
                 MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
-            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\VxD\MSTCP", True)
             Try
+                regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\VxD\MSTCP", True)
                 regkeys.SetValue("DefaultTTL", CStr(ttl), RegistryValueKind.String)
             Catch ex As Exception
                 MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
@@ -239,64 +239,64 @@ Module Common
 
             ' On the 9x layout the only extra option is PMTUBlackHoleDetect under VxD\MSTCP.
             If extraOptimization = True Then
-                regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\VxD\MSTCP", True)
                 Try
+                    regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\VxD\MSTCP", True)
                     regkeys.SetValue("PMTUBlackHoleDetect", "0", RegistryValueKind.String)
                 Catch ex As Exception
                     MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
                 End Try
             End If
         ElseIf OS_Version() = "Windows NT 3.51" Or OS_Version() = "Windows NT 4.0" Or OS_Version() = "Windows 2000" Or OS_Version() = "Windows XP" Or OS_Version() = "Windows Server 2003" Or OS_Version() = "Windows Vista" Then
-            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
             Try
+                regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
                 regkeys.SetValue("MaxMTU", CStr(maxmtu), RegistryValueKind.String)
             Catch ex As Exception
                 MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
-            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
             Try
+                regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
                 regkeys.SetValue("DefaultRcvWindow", CStr(defaultrcvwindow), RegistryValueKind.String)
             Catch ex As Exception
                 MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
-            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
             Try
+                regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
                 regkeys.SetValue("DefaultTTL", CStr(ttl), RegistryValueKind.String)
             Catch ex As Exception
                 MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
             If extraOptimization = True Then
-                regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
                 Try
+                    regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
                     ' With the DWord kind, the string "1" is stored as the number 1, not as text.
                     regkeys.SetValue("Tcp1323Opts", "1", RegistryValueKind.DWord)
                 Catch ex As Exception
                     MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
                 End Try
-                regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
                 Try
+                    regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
                     regkeys.SetValue("EnablePMTUDiscovery", "1", RegistryValueKind.DWord)
                 Catch ex As Exception
                     MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
                 End Try
 
-                regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
                 Try
+                    regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
                     regkeys.SetValue("SackOpts", "1", RegistryValueKind.DWord)
                 Catch ex As Exception
                     MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
                 End Try
-                regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
                 Try
+                    regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
                     regkeys.SetValue("TcpMaxDupAcks", "2", RegistryValueKind.DWord)
                 Catch ex As Exception
                     MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
                 End Try
-                regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
                 Try
+                    regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True)
                     ' This name differs from the PMTUBlackHoleDetect value written below. Both are
                     ' set to "0", but this one is written only when the extra options are enabled.
                     regkeys.SetValue("EnablePMTUBHDetect", "0", RegistryValueKind.String)
@@ -307,8 +307,8 @@ Module Common
 
             ' Unlike the block above, this write happens on every NT-layout run whether or not the
             ' extra options are enabled.
-            regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True) 'PMTU Blackholing detection with satellite/cable can cause problems
             Try
+                regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", True) 'PMTU Blackholing detection with satellite/cable can cause problems
                 regkeys.SetValue("PMTUBlackHoleDetect", "0", RegistryValueKind.String)
             Catch ex As Exception
                 MsgBox("There was an error writing to the Windows registry." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")

@@ -61,12 +61,13 @@ Public Class RegistryTests
     End Sub
 
     <Fact>
-    Public Sub OptimizingOnWindowsMeUsesThe9xLayout()
+    Public Sub OptimizingAndStartCheckOnWindowsMeUseThe9xLayout()
         Using host As New WindowsHost(PlatformID.Win32Windows, New Version(4, 90))
             ApplyDSLSettings()
             Using netTrans = host.Key(WindowsHost.NetTrans), mstcp = host.Key(WindowsHost.MSTCP)
                 Assert.Equal({"1500", "63888", "48"}, {netTrans.GetValue("MaxMTU"), mstcp.GetValue("DefaultRcvWindow"), mstcp.GetValue("DefaultTTL")})
             End Using
+            Assert.Equal("mtu: 1500 receivewindow: 63888 ttl: 48", Recorded(AddressOf StartupRegCheck))
         End Using
     End Sub
 
