@@ -101,6 +101,7 @@ Public Class frmbackup
                 MsgBox("Your network settings have been successfully restored.", MsgBoxStyle.Information, "Success")
             End If
         Catch ex As Exception
+            MsgBox("There was an error restoring your network settings." & vbNewLine & ex.Message, MsgBoxStyle.Information, "Error")
         End Try
     End Sub
 End Class
