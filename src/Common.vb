@@ -144,7 +144,7 @@ Module Common
         Dim timeis As Date = Now
         ' Slashes, colons and spaces in the time text become dashes because slashes and colons
         ' cannot appear in a file name. For example, "10:05:07 AM" becomes "10-05-07-AM".
-        Dim logging As String = Application.StartupPath & "\net65log-" & Replace(Replace(Replace(timeis.ToString, "/", "-"), ":", "-"), " ", "-") & ".txt"
+        Dim logging As String = Application.StartupPath & "\net65log-" & Replace(Replace(Replace(timeis.ToString("M/d/yyyy h:mm:ss tt", Globalization.CultureInfo.InvariantCulture), "/", "-"), ":", "-"), " ", "-") & ".txt"
         SaveTextToFile("mtu: " & regextra & " receivewindow: " & regkey & " ttl: " & regleft, logging, "")
         ' The first* values are saved only while firsttime is still 0, so they keep the settings
         ' found on the very first run. Setting firsttime to 1 afterwards leaves later runs

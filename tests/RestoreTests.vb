@@ -40,6 +40,20 @@ Public Class RestoreTests
     End Sub
 
     <Fact>
+    Public Sub ListsThePointTheStartRecordsUnderA24HourClock()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            StartupRegCheck()
+            Using form = Wizard()
+                Assert.Matches("^\w+ \d+, \d{4}, \d+:\d\d:\d\d [AP]M \(net65log-[\d-]+-[AP]M\.txt\)$", CStr(form.ListBox1.Items(0)))
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub RestoreInTrialModeSaysSoAndNothingMore()
         Using form = Wizard("mtu: 1500 receivewindow: 373360 ttl: 32")
             form.ListBox1.SelectedIndex = 0
