@@ -84,9 +84,9 @@ Module Common
     End Function
     Sub StartupRegCheck()
         ' look for highest setting
-        Dim regextra As String = ""
-        Dim regkey As String = ""
-        Dim regleft As String = ""
+        Dim mtu As String = ""
+        Dim receivewindow As String = ""
+        Dim ttl As String = ""
         Dim regkeys As RegistryKey = Nothing
         ' The platform label picks the registry layout: the 9x family keeps MaxMTU under
         ' NetTrans\0001 and the other two values under VxD\MSTCP, while NT keeps all three under
@@ -99,42 +99,42 @@ Module Common
             Try
                 ' A missing value reads as an empty string, and that empty string is what gets
                 ' logged and saved.
-                regextra = CStr(regkeys.GetValue("MaxMTU", ""))
+                mtu = CStr(regkeys.GetValue("MaxMTU", ""))
             Catch ex As Exception
                 MsgBox("There was an error opening one of the required registry keys." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
             regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\VxD\MSTCP", False)
             Try
-                regkey = CStr(regkeys.GetValue("DefaultRcvWindow", ""))
+                receivewindow = CStr(regkeys.GetValue("DefaultRcvWindow", ""))
             Catch ex As Exception
                 MsgBox("There was an error opening one of the required registry keys." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
             regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\VxD\MSTCP", False)
             Try
-                regleft = CStr(regkeys.GetValue("DefaultTTL", ""))
+                ttl = CStr(regkeys.GetValue("DefaultTTL", ""))
             Catch ex As Exception
                 MsgBox("There was an error opening one of the required registry keys." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
         ElseIf OS_Version() = "Windows NT 3.51" Or OS_Version() = "Windows NT 4.0" Or OS_Version() = "Windows 2000" Or OS_Version() = "Windows XP" Or OS_Version() = "Windows Server 2003" Or OS_Version() = "Windows Vista" Then
             regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", False)
             Try
-                regextra = CStr(regkeys.GetValue("MaxMTU", ""))
+                mtu = CStr(regkeys.GetValue("MaxMTU", ""))
             Catch ex As Exception
                 MsgBox("There was an error opening one of the required registry keys." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
             regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", False)
             Try
-                regkey = CStr(regkeys.GetValue("DefaultRcvWindow", ""))
+                receivewindow = CStr(regkeys.GetValue("DefaultRcvWindow", ""))
             Catch ex As Exception
                 MsgBox("There was an error opening one of the required registry keys." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
 
             regkeys = Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\Tcpip\Parameters", False)
             Try
-                regleft = CStr(regkeys.GetValue("DefaultTTL", ""))
+                ttl = CStr(regkeys.GetValue("DefaultTTL", ""))
             Catch ex As Exception
                 MsgBox("There was an error opening one of the required registry keys." & vbNewLine & "Please ensure your account has administrative right and try again.", MsgBoxStyle.Information, "Error")
             End Try
@@ -145,19 +145,19 @@ Module Common
         ' Slashes, colons and spaces in the time text become dashes because slashes and colons
         ' cannot appear in a file name. For example, "10:05:07 AM" becomes "10-05-07-AM".
         Dim logging As String = Application.StartupPath & "\net65log-" & Replace(Replace(Replace(timeis.ToString("M/d/yyyy h:mm:ss tt", Globalization.CultureInfo.InvariantCulture), "/", "-"), ":", "-"), " ", "-") & ".txt"
-        SaveTextToFile("mtu: " & regextra & " receivewindow: " & regkey & " ttl: " & regleft, logging, "")
+        SaveTextToFile("mtu: " & mtu & " receivewindow: " & receivewindow & " ttl: " & ttl, logging, "")
         ' The first* values are saved only while firsttime is still 0, so they keep the settings
         ' found on the very first run. Setting firsttime to 1 afterwards leaves later runs
         ' updating only the last* values.
         If GetSetting("norvovan.com", ".netspeedboost", "firsttime", CStr(0)) = 0 Then
-            SaveSetting("norvovan.com", ".netspeedboost", "firstmtu", regextra)
-            SaveSetting("norvovan.com", ".netspeedboost", "firstreceivewindow", regkey)
-            SaveSetting("norvovan.com", ".netspeedboost", "firstttl", regleft)
+            SaveSetting("norvovan.com", ".netspeedboost", "firstmtu", mtu)
+            SaveSetting("norvovan.com", ".netspeedboost", "firstreceivewindow", receivewindow)
+            SaveSetting("norvovan.com", ".netspeedboost", "firstttl", ttl)
             SaveSetting("norvovan.com", ".netspeedboost", "firsttime", CStr(1))
         End If
-        SaveSetting("norvovan.com", ".netspeedboost", "lastmtu", regextra)
-        SaveSetting("norvovan.com", ".netspeedboost", "lastreceivewindow", regkey)
-        SaveSetting("norvovan.com", ".netspeedboost", "lastttl", regleft)
+        SaveSetting("norvovan.com", ".netspeedboost", "lastmtu", mtu)
+        SaveSetting("norvovan.com", ".netspeedboost", "lastreceivewindow", receivewindow)
+        SaveSetting("norvovan.com", ".netspeedboost", "lastttl", ttl)
     End Sub
     ''' <summary>
     ''' Returns True only when the file was written and closed. Any existing file at FullPath is
