@@ -11,15 +11,15 @@ Public Class frmbackup
         Dim files() As FileInfo
         ' Restore points are looked up beside the program, where StartupRegCheck writes them.
         files = dir.GetFiles("net65log-*.txt")
-        Dim res As String = ""
-        Dim dat As String = ""
         Dim mon As String = ""
-        Dim txtresult As String = ""
+        Dim dat As String = ""
+        Dim yr As String = ""
+        Dim datetext As String = ""
         Dim hr As String = ""
         Dim min As String = ""
         Dim sec As String = ""
         Dim ampm As String = ""
-        Dim realres As String = ""
+        Dim timetext As String = ""
 
         ListBox1.Items.Clear()
         If files.Length = 0 Then
@@ -30,18 +30,18 @@ Public Class frmbackup
             For Each resultfile In files
                 ' Fields after "net65log" are month number, day, year, hour, minute, second and
                 ' AM/PM.
-                res = MonthName(resultfile.Name.Split("-")(1))
+                mon = MonthName(resultfile.Name.Split("-")(1))
                 dat = resultfile.Name.Split("-")(2)
-                mon = resultfile.Name.Split("-")(3)
-                txtresult = res & " " & dat & ", " & mon
+                yr = resultfile.Name.Split("-")(3)
+                datetext = mon & " " & dat & ", " & yr
                 hr = resultfile.Name.Split("-")(4)
                 min = resultfile.Name.Split("-")(5)
                 sec = resultfile.Name.Split("-")(6)
                 ampm = resultfile.Name.Split("-")(7).Split(".")(0)
-                realres = hr & ":" & min & ":" & sec & " " & ampm
+                timetext = hr & ":" & min & ":" & sec & " " & ampm
                 ' The file name goes in parentheses because Button1_Click reads it back from the
                 ' text after "(".
-                ListBox1.Items.Add(txtresult & ", " & realres & " (" & resultfile.Name & ")")
+                ListBox1.Items.Add(datetext & ", " & timetext & " (" & resultfile.Name & ")")
             Next
             Button1.Enabled = True
         End If
@@ -57,11 +57,11 @@ Public Class frmbackup
 
         If Len(Trim(ListBox1.Text)) = 0 Then Exit Sub
         Dim filepath As String = ""
-        Dim fresult As String = ""
+        Dim fullpath As String = ""
         filepath = Split(ListBox1.Text, "(")(1)
         filepath = filepath.Substring(0, filepath.Length - 1)
-        fresult = Application.StartupPath & "\" & filepath
-        Dim sr As New StreamReader(fresult)
+        fullpath = Application.StartupPath & "\" & filepath
+        Dim sr As New StreamReader(fullpath)
         Dim file As String = ""
         file = sr.ReadToEnd
         file = Trim(file)
