@@ -149,11 +149,11 @@ Module Common
         ' The first* values are saved only while firsttime is still 0, so they keep the settings
         ' found on the very first run. Setting firsttime to 1 afterwards leaves later runs
         ' updating only the last* values.
-        If GetSetting("norvovan.com", ".netspeedboost", "firsttime", CStr(0)) = 0 Then
+        If GetSetting("norvovan.com", ".netspeedboost", "firsttime", "0") = 0 Then
             SaveSetting("norvovan.com", ".netspeedboost", "firstmtu", mtu)
             SaveSetting("norvovan.com", ".netspeedboost", "firstreceivewindow", receivewindow)
             SaveSetting("norvovan.com", ".netspeedboost", "firstttl", ttl)
-            SaveSetting("norvovan.com", ".netspeedboost", "firsttime", CStr(1))
+            SaveSetting("norvovan.com", ".netspeedboost", "firsttime", "1")
         End If
         SaveSetting("norvovan.com", ".netspeedboost", "lastmtu", mtu)
         SaveSetting("norvovan.com", ".netspeedboost", "lastreceivewindow", receivewindow)
